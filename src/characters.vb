@@ -58,7 +58,7 @@ Module Characters
         Dim rawarray() As Byte = New UnicodeEncoding().GetBytes(input)
 
         Dim result As String = ""
-        For i As Integer = 0 To rawarray.GetUpperBound(0) \ 2
+        For i As Integer = 0 To rawarray.Length \ 2 - 1
             result = result + rawarray(i * 2 + 1).ToString("X2") + rawarray(i * 2).ToString("X2") + vbCrLf
         Next
 

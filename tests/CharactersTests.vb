@@ -22,7 +22,7 @@ Public Class CharactersTests
         Return folder
     End Function
 
-    ' With no input.txt, or one that can't be read into codes (empty), chinese.txt holds the whole set.
+    ' GB2312.txt always holds the whole set; chinese.txt too with no input.txt, and just the symbols with an empty one.
     <Theory>
     <InlineData(False)>
     <InlineData(True)>
@@ -34,7 +34,7 @@ Public Class CharactersTests
         Assert.Equal(6768 + 1, lines.Length)
         Assert.Equal("554A", lines(0))
         Assert.Equal("9F44", lines(6767))
-        Assert.Equal(Symbols & gb2312, File.ReadAllText(Path.Combine(folder, "chinese.txt")))
+        Assert.Equal(Symbols & If(emptyInput, "", gb2312), File.ReadAllText(Path.Combine(folder, "chinese.txt")))
     End Sub
 
     <Fact>
