@@ -75,7 +75,9 @@ Module Characters
         Try
             ' Any failure, such as a missing input.txt, leaves input empty. The file is read as
             ' GB2312.
-            input = sccs + input_charset(New StreamReader(".\input.txt", Encoding.GetEncoding("GB2312")).ReadToEnd)
+            Using reader As New StreamReader(".\input.txt", Encoding.GetEncoding("GB2312"))
+                input = sccs + input_charset(reader.ReadToEnd)
+            End Using
         Catch
         End Try
 
